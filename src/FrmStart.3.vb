@@ -104,7 +104,6 @@ Partial Public Class FrmStart
         Next
         ItemsToDelete.Clear()
         Timer1.Enabled = False
-        Timer1.Interval = 0
     End Sub
 
     Private Sub HideNotNeededAisle(ByVal ra As Rayon)
@@ -397,6 +396,17 @@ Partial Public Class FrmStart
             GetSetCreateRegistryKeyValue("sendToUSer", destinataire, REGKEYS.HKCU, "SoftWare\IxraZo", True)
         ElseIf rep = DialogResult.Cancel Then
             Exit Sub
+        End If
+    End Sub
+
+    Private Sub MainMenu_online_ViewListes_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MainMenu_online_ViewListes.Click, MnuProductsCatalog_onLine_ViewLists.Click, MnuShoppingList_OnLine_ViewLists.Click
+        Dim UserName As String = GetSetCreateRegistryKeyValue("WebUSerName", "", REGKEYS.HKCU, "SoftWare\IxraZo", False)
+        Dim Password As String = GetSetCreateRegistryKeyValue("WebPassword", "", REGKEYS.HKCU, "SoftWare\IxraZo", False)
+        If (UserName = "" Or Password = "") Then
+            SenseColors.Header = Color.Red
+            Me.senseHeaderCtrl.Text = Translate("Username or password missing")
+        Else
+            WebDisplay(My.Resources.WebList & "?user=" & UserName & "&pwd=" & Password)
         End If
     End Sub
 

@@ -320,7 +320,7 @@ Partial Public Class FrmStart
         '----------------------------------------------------------------------------
         ' selection d'un items avant affichage du menu contextuel
         '-----------------------------------------------------------------------------
-        Dim SelectedItem As SenseListControl.ISenseListItem = SenseTools.GetItemAtPoint(Control.MousePosition, senseListCtrl)
+        Dim SelectedItem As SenseListControl.ISenseListItem = SenseTools.GetItemAtPoint(Control.MousePosition, senseListCtrl, Nothing)
         If Not SelectedItem Is Nothing Then
             Me.SelectedItem(SelectedItem)
         End If
@@ -431,6 +431,7 @@ Partial Public Class FrmStart
 
         senseHeaderCtrl.Text = SenseHeader_txt
 
+        Me.Hide()
         Me.ShowDialog()
 
     End Sub
@@ -535,7 +536,7 @@ Partial Public Class FrmStart
 
         ' Each press re-arms the moving control while manual sort is on.
         If MnuSortManual.Checked = True Then
-            CtlMovingItem1.InitMoving()
+            CtlMovingItem1.InitMoving(True)
         End If
 
 
@@ -554,7 +555,6 @@ Partial Public Class FrmStart
     Private Sub senseTextToFind_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles senseTextToFind.TextChanged
         If ListContext = SenseTools.Spdcd_Type_Liste.SEARCH Then
             With MdlFind.TimerInput
-                .Interval = 0
                 .Enabled = False
                 .Interval = 600
                 .Enabled = True

@@ -154,6 +154,7 @@ Friend Class SenseTools
         CATALOG = 2
         RAYON = 3
         SEARCH = 4
+        Perfomced_Action = 5
     End Enum
 
     ''' <summary>

@@ -8,7 +8,7 @@ Partial Public Class clsFind
     Public Event SearchList_gotFocus(ByVal sender As Object)
 
     Public CloseAfterClickedItem As Boolean = False
-    Public WithEvents TimerInput As New Timer With {.Interval = 0, .Enabled = False}
+    Public WithEvents TimerInput As New Timer With {.Enabled = False}
     Friend WithEvents InputPanel1 As New InputPanel
 
     Public WithEvents pLstFoundItm As SenseListControl
@@ -31,9 +31,8 @@ Partial Public Class clsFind
 
     Sub New()
         TimerInput.Enabled = False
-        TimerInput.Interval = 0
         If LstFoundITm Is Nothing Then Exit Sub
-        If MyShopNew.Font <> "" Then LstFoundITm.Font = New System.Drawing.Font(MyShopNew.Font, MyShopNew.FontSize, 0)
+        If MyShopNew.Font <> "" Then LstFoundITm.Font = New System.Drawing.Font(MyShopNew.Font, MyShopNew.FontSize, FontStyle.Regular)
 
     End Sub
     Private Sub Itm_OnStatusChanged(ByVal Sender As Object, ByVal Status As StedySoft.SenseSDK.ItemStatus)
@@ -61,6 +60,32 @@ Partial Public Class clsFind
 
     End Sub
 
+    ''' <summary>
+    ''' Lists the products whose name holds the typed text, the exact name first, and offers to
+    ''' create the typed name when no product bears it.
+    ''' </summary>
+    Public Sub FindIt()
+        Dim text As String = TxtToFind.Text.Trim
+        Dim found As List(Of Produit) = MyShopNew.Produits.FindAll(Function(p) p.Nom.IndexOf(text, StringComparison.CurrentCultureIgnoreCase) >= 0)
+        found = found.OrderBy(Function(p) If(String.Compare(p.Nom, text, True) = 0, 0, 1)).ToList
+        LstFoundITm.BeginUpdate()
+        LstFoundITm.Clear()
+        For Each pr As Produit In found
+            NewShop.PrToFind = pr
+            Dim itm As SensePanelCheckboxItem = SenseTools.BuildSimpleItem(SenseTools.Spdcd_Type_Liste.SEARCH, pr, MyShopNew.Prodlst.Find(AddressOf NewShop.FindPlGivenPr), pr.Rayon)
+            AddHandler itm.OnStatusChanged, AddressOf Itm_OnStatusChanged
+            AddHandler itm.OnClick, AddressOf FrmStart.itm_OnClick
+            LstFoundITm.AddItem(itm)
+        Next
+        If text <> "" AndAlso (found.Count = 0 OrElse String.Compare(found(0).Nom, text, True) <> 0) Then
+            Dim create As SensePanelItem = SenseTools.BuildSimpleItem(SenseTools.Spdcd_Type_Liste.SEARCH, New Produit With {.Rayon = MyShopNew.Rayons(0)}, Nothing, Nothing, False, text)
+            AddHandler create.OnClick, AddressOf FrmStart.itm_OnClick
+            LstFoundITm.AddItem(create)
+        End If
+        LstFoundITm.EndUpdate()
+        LstFoundITm.Update()
+    End Sub
+
     Private Sub TimerInput_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerInput.Tick
         Static LastText As String = ""
         If LastText <> TxtToFind.Text Then
@@ -68,7 +93,6 @@ Partial Public Class clsFind
         Else
             FindIt()
             With TimerInput
-                .Interval = 0
                 .Enabled = False
             End With
         End If

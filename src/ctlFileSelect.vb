@@ -1,11 +1,11 @@
 Imports Microsoft.WindowsCE.Forms
 ''' <summary>
 ''' Touch picker for folders and files. It reports the result only through FileorDirectory_Selected
-''' and hides itself first; a cancel is reported as an empty path with type 0, which matches neither
-''' enum member.
+''' and hides itself first; a cancel is reported as an empty path with type NONE (0).
 ''' </summary>
 Public Class ctlFileSelect
     Public Enum FileOrDirectory
+        NONE = 0
         FILE = 1
         DIRECTORY = 2
     End Enum
