@@ -42,22 +42,17 @@ Public Module AppRun
         failure = Nothing
         Dialogs.Clear()
         Dim started As Boolean = False
-        Using timer As New Timer With {.Interval = 40}
+        Using timer As New Timer With {.Interval = 40}, answerer As Timer = NewAnswerer()
             AddHandler timer.Tick, Sub()
-                                       Dim top As Form = TopDialog()
-                                       If top IsNot Nothing Then
-                                           AnswerDialog(top)
-                                       ElseIf Not started Then
-                                           Dim main As FrmStart = Application.OpenForms.OfType(Of FrmStart).FirstOrDefault
-                                           If main Is Nothing OrElse Not main.Modal Then Return
-                                           started = True
-                                           Try
-                                               steps(main)
-                                           Catch ex As Exception
-                                               failure = ex
-                                           End Try
-                                           main.DialogResult = DialogResult.Cancel ' Close() does not end a modal loop from a timer under Mono
-                                       End If
+                                       Dim main As FrmStart = Application.OpenForms.OfType(Of FrmStart).FirstOrDefault
+                                       If started OrElse TopDialog() IsNot Nothing OrElse main Is Nothing OrElse Not main.Modal Then Return
+                                       started = True
+                                       Try
+                                           steps(main)
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
+                                       main.DialogResult = DialogResult.Cancel ' Close() does not end a modal loop from a timer under Mono
                                    End Sub
             timer.Start()
             MdlStart.Main(args)
@@ -66,6 +61,27 @@ Public Module AppRun
         Answers.Clear()
         If failure IsNot Nothing Then Throw New Exception("Step failed: " & failure.Message, failure)
     End Sub
+
+    Private ReadOnly Handling As New List(Of Form)
+
+    ''' <summary>
+    ''' A timer that answers the top dialog. Mono does not re-enter a timer's Tick, so while one
+    ''' dialog is being answered a fresh answerer serves the dialogs it opens.
+    ''' </summary>
+    Private Function NewAnswerer() As Timer
+        Dim t As New Timer With {.Interval = 40}
+        AddHandler t.Tick, Sub()
+                               Dim top As Form = TopDialog()
+                               If top Is Nothing OrElse Handling.Contains(top) Then Return
+                               Handling.Add(top)
+                               Using nested As Timer = NewAnswerer()
+                                   AnswerDialog(top)
+                               End Using
+                               Handling.Remove(top)
+                           End Sub
+        t.Start()
+        Return t
+    End Function
 
     Private Function TopDialog() As Form
         For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
@@ -121,12 +137,27 @@ Public Module AppRun
         t.GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {e})
     End Sub
 
+    ''' <summary>Clicks a control the way the mouse does.</summary>
+    Public Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Lets the program run (timers, dialogs) until the condition holds, 10 s at most.</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim limit As DateTime = Now.AddSeconds(10)
+        Do Until condition()
+            If Now > limit Then Throw New TimeoutException("condition not met in 10 s")
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
     Public Function Items(ByVal list As SenseListControl) As List(Of SenseListControl.ISenseListItem)
         Return Enumerable.Range(0, list.Count).Select(Function(i) list.Item(i)).ToList
     End Function
 
     Public Function ItemNamed(ByVal list As SenseListControl, ByVal name As String) As SenseListControl.ISenseListItem
-        Return Items(list).First(Function(i) i.Name = name OrElse (TypeOf i Is SensePanelItem AndAlso CType(i, SensePanelItem).PrimaryText = name))
+        Return Items(list).First(Function(i) i.Name = name OrElse (TypeOf i Is SensePanelItemBase AndAlso CType(i, SensePanelItemBase).PrimaryText = name))
     End Function
 
     Public Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T

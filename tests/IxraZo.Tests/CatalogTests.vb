@@ -1,0 +1,127 @@
+Imports System.IO
+
+Public Class CatalogTests
+
+    Private Shared Function Names(ByVal list As SenseListControl) As String()
+        Return Items(list).Select(Function(i) If(TypeOf i Is SensePanelItemBase, CType(i, SensePanelItemBase).PrimaryText, i.Name)).ToArray
+    End Function
+
+    Private Shared Sub EditDialog(ByVal name As String, Optional ByVal price As String = Nothing)
+        AnswerWith(Function(f)
+                       If Not TypeOf f Is FrmSpdcdItem Then Return False
+                       Field(Of TextBox)(f, "senseTextboxObject").Text = name
+                       If price IsNot Nothing Then Field(Of TextBox)(f, "SenseTextboxPrix").Text = price
+                       Return Press(f, "OK")
+                   End Function)
+    End Sub
+
+    <Fact>
+    Public Sub CatalogOpensAnAisleAndTicksProductsOnAndOffTheList()
+        ResetSettings()
+        Dim file As String = MakeShop(NewFolder())
+        Run({file}, Sub(frm)
+                        Dim list As SenseListControl = frm.senseListCtrl
+                        frm.MnuShopping_SwitchToCatalog.PerformClick()
+                        Assert.Equal({"Fruits", "Dairy"}, Names(list))
+                        Tap(list, list.Item(0), True)
+                        Assert.Equal({"Banana", "Apple"}, Names(list))
+                        Assert.Equal(ItemStatus.On, CType(list.Item(0), SensePanelCheckboxItem).Status)
+                        Assert.Equal(ItemStatus.Off, CType(list.Item(1), SensePanelCheckboxItem).Status)
+
+                        Tap(list, list.Item(1), True)
+                        Dim apple As ProdList = MyShopNew.Prodlst.Single(Function(l) l.Produit.Nom = "Apple")
+                        Assert.Equal("1", apple.Qte)
+                        Tap(list, list.Item(0), True)
+                        Assert.DoesNotContain(MyShopNew.Prodlst, Function(l) l.Produit.Nom = "Banana")
+
+                        frm.MnuBack.PerformClick()
+                        Assert.Equal({"Fruits", "Dairy"}, Names(list))
+                        Answer("No")
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CatalogAddsEditsAndDeletesAislesAndProducts()
+        ResetSettings()
+        Dim file As String = MakeShop(NewFolder())
+        Run({file}, Sub(frm)
+                        Dim list As SenseListControl = frm.senseListCtrl
+                        frm.MnuShopping_SwitchToCatalog.PerformClick()
+                        EditDialog("Bakery")
+                        frm.MnuAdd.PerformClick()
+                        Assert.Contains("Bakery", Names(list))
+                        Assert.Single(MyShopNew.Rayons, Function(r) r.Nom = "Bakery")
+
+                        Tap(list, ItemNamed(list, "Bakery"), True)
+                        EditDialog("Bread", "2.5")
+                        frm.MnuAdd.PerformClick()
+                        Assert.Equal({"Bread"}, Names(list))
+                        Dim bread As Produit = MyShopNew.Produits.Single(Function(p) p.Nom = "Bread")
+                        Assert.Equal(2.5F, bread.Prix)
+                        Assert.Equal("Bakery", bread.Rayon.Nom)
+                        Assert.Contains(MyShopNew.Prodlst, Function(l) l.Produit Is bread)
+
+                        Tap(list, list.Item(0))
+                        EditDialog("Baguette")
+                        frm.MnuEdit.PerformClick()
+                        Assert.Equal({"Baguette"}, Names(list))
+
+                        frm.MnuDelete.PerformClick()
+                        Assert.Empty(Names(list))
+                        Assert.DoesNotContain(MyShopNew.Produits, Function(p) p.Nom = "Baguette")
+                        Assert.DoesNotContain(MyShopNew.Prodlst, Function(l) l.Produit Is bread)
+
+                        frm.MnuBack.PerformClick()
+                        Tap(list, ItemNamed(list, "Dairy"))
+                        Answer("OK")
+                        frm.MnuDelete.PerformClick()
+                        Assert.DoesNotContain("Dairy", Names(list))
+                        Assert.DoesNotContain(MyShopNew.Rayons, Function(r) r.Nom = "Dairy")
+                        Assert.DoesNotContain(MyShopNew.Produits, Function(p) p.Nom = "Milk" OrElse p.Nom = "Cheese")
+                        Assert.DoesNotContain(MyShopNew.Prodlst, Function(l) l.Produit.Nom = "Milk")
+                        Answer("No")
+                    End Sub)
+        Assert.Contains(Translate("rayon_del_text"), Dialogs(4))
+    End Sub
+
+    <Fact>
+    Public Sub SortingIsAlphabeticalOrManualAndTheManualOrderIsSaved()
+        ResetSettings()
+        Dim file As String = MakeShop(NewFolder())
+        Run({file}, Sub(frm)
+                        Dim list As SenseListControl = frm.senseListCtrl
+                        frm.MnuShopping_SwitchToCatalog.PerformClick()
+                        frm.MnuAlphaSort.PerformClick()
+                        Assert.Equal("True", Setting("alphaSort"))
+                        Tap(list, ItemNamed(list, "Fruits"), True)
+                        Assert.Equal({"Apple", "Banana"}, Names(list))
+                        frm.MnuBack.PerformClick()
+                        frm.MnuAlphaSort.PerformClick()
+
+                        Tap(list, ItemNamed(list, "Dairy"), True)
+                        Assert.Equal({"Milk", "Cheese"}, Names(list))
+                        Tap(list, list.Item(1))
+                        frm.MnuSortManual.PerformClick()
+                        Dim marker As ctlMovingItem = Field(Of ctlMovingItem)(frm, "CtlMovingItem1")
+                        Assert.True(marker.Visible)
+                        Drag(marker, list, frm.PanelHeader, list.Item(1), list.Item(0))
+                        Assert.Equal({"Cheese", "Milk"}, Names(list))
+                        frm.MnuStore_Save.PerformClick()
+                    End Sub)
+        Dim saved As NewShop = OpenShop(file)
+        saved.Produits.Sort(AddressOf MdlStart.TriDesPr)
+        Assert.Equal({"Apple", "Banana", "Cheese", "Milk"}, saved.Produits.Select(Function(p) p.Nom).ToArray)
+    End Sub
+
+    ''' <summary>Drags the moving marker from one item to another and releases it.</summary>
+    Private Shared Sub Drag(ByVal marker As ctlMovingItem, ByVal list As SenseListControl, ByVal header As Panel, ByVal source As SenseListControl.ISenseListItem, ByVal target As SenseListControl.ISenseListItem)
+        Dim move As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim up As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each item As SenseListControl.ISenseListItem In {source, target}
+            Dim screenY As Integer = list.PointToScreen(item.ClientRectangle.Location).Y - header.Height + item.Height \ 2 + source.Height
+            move.Invoke(marker, {New MouseEventArgs(MouseButtons.Left, 0, 10, screenY - marker.PointToScreen(Point.Empty).Y, 0)})
+        Next
+        up.Invoke(marker, {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+    End Sub
+
+End Class
