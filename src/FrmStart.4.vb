@@ -397,7 +397,7 @@ Partial Public Class FrmStart
 
         senseHeaderCtrl.Text = "IxraZo " & GetVersion.ToString
         ' The form is shown modelessly first so the header and list are visible while the file
-        ' loads. The modal ShowDialog at the end blocks until the app closes.
+        ' loads. Application.Run at the end runs it until the app closes.
         Me.Show()
 
         Me.Activate()
@@ -431,8 +431,7 @@ Partial Public Class FrmStart
 
         senseHeaderCtrl.Text = SenseHeader_txt
 
-        Me.Hide()
-        Me.ShowDialog()
+        Application.Run(Me)
 
     End Sub
 

@@ -45,14 +45,14 @@ Public Module AppRun
         Using timer As New Timer With {.Interval = 40}, answerer As Timer = NewAnswerer()
             AddHandler timer.Tick, Sub()
                                        Dim main As FrmStart = Application.OpenForms.OfType(Of FrmStart).FirstOrDefault
-                                       If started OrElse TopDialog() IsNot Nothing OrElse main Is Nothing OrElse Not main.Modal Then Return
+                                       If started OrElse TopDialog() IsNot Nothing OrElse main Is Nothing OrElse Not main.Visible Then Return
                                        started = True
                                        Try
                                            steps(main)
                                        Catch ex As Exception
                                            failure = ex
                                        End Try
-                                       main.DialogResult = DialogResult.Cancel ' Close() does not end a modal loop from a timer under Mono
+                                       main.Close()
                                    End Sub
             timer.Start()
             MdlStart.Main(args)
