@@ -300,7 +300,7 @@ Public Class FrmSpdcdItem
             'change name
             Try
                 fi = New FileInfo(f)
-                filename = MyShopNew.BitmapDir & "\" & senseTextboxObject.Text & fi.Extension
+                filename = IO.Path.Combine(MyShopNew.BitmapDir, senseTextboxObject.Text & fi.Extension)
                 If File.Exists(filename) Then File.Delete(filename)
                 File.Move(f, filename)
                 UpdateImage(filename)

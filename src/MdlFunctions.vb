@@ -30,8 +30,9 @@ Public Module MdlFunctions
             Next
             Dim current As Object = key.GetValue(name)
             If write OrElse current Is Nothing Then
-                key.SetValue(name, CStr(value))
-                Return CStr(value)
+                Dim text As String = If(CStr(value), "")
+                key.SetValue(name, text)
+                Return text
             End If
             Return CStr(current)
         End Using
