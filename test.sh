@@ -11,4 +11,4 @@ dotnet build tests/IxraZo.Tests/IxraZo.Tests.vbproj -c Release
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 export MONO_IOMAP=all LANG=C.UTF-8 HOME="$(mktemp -d)"
 xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-  tests/IxraZo.Tests/bin/Release/net48/IxraZo.Tests.dll -parallel none
+  tests/IxraZo.Tests/bin/Release/net48/IxraZo.Tests.dll -parallel none -noshadow
