@@ -38,6 +38,24 @@ Public Module AppRun
                    End Function)
     End Sub
 
+    ''' <summary>Fills the product or aisle dialog and presses OK.</summary>
+    Public Sub EditDialog(ByVal name As String, Optional ByVal price As String = Nothing)
+        AnswerWith(Function(f)
+                       If Not TypeOf f Is FrmSpdcdItem Then Return False
+                       Field(Of TextBox)(f, "senseTextboxObject").Text = name
+                       If price IsNot Nothing Then Field(Of TextBox)(f, "SenseTextboxPrix").Text = price
+                       Return Press(f, "OK")
+                   End Function)
+    End Sub
+
+    ''' <summary>Sets the number box and presses OK.</summary>
+    Public Sub NumberBox(ByVal value As Integer)
+        AnswerWith(Function(f)
+                       AllControls(f).OfType(Of NumericUpDown).Single.Value = value
+                       Return Press(f, "OK")
+                   End Function)
+    End Sub
+
     Public Sub Run(ByVal args As String(), ByVal steps As Action(Of FrmStart))
         failure = Nothing
         Dialogs.Clear()

@@ -6,15 +6,6 @@ Public Class CatalogTests
         Return Items(list).Select(Function(i) If(TypeOf i Is SensePanelItemBase, CType(i, SensePanelItemBase).PrimaryText, i.Name)).ToArray
     End Function
 
-    Private Shared Sub EditDialog(ByVal name As String, Optional ByVal price As String = Nothing)
-        AnswerWith(Function(f)
-                       If Not TypeOf f Is FrmSpdcdItem Then Return False
-                       Field(Of TextBox)(f, "senseTextboxObject").Text = name
-                       If price IsNot Nothing Then Field(Of TextBox)(f, "SenseTextboxPrix").Text = price
-                       Return Press(f, "OK")
-                   End Function)
-    End Sub
-
     <Fact>
     Public Sub CatalogOpensAnAisleAndTicksProductsOnAndOffTheList()
         ResetSettings()

@@ -16,10 +16,7 @@ Public Class ListTests
                         Assert.Contains("(4", banana.SecondaryText)
 
                         Tap(list, banana)
-                        AnswerWith(Function(f)
-                                       AllControls(f).OfType(Of NumericUpDown).Single.Value = 3
-                                       Return Press(f, "OK")
-                                   End Function)
+                        NumberBox(3)
                         Tap(list, banana)
                         Assert.Equal("3", Line("Banana").Qte)
                         Assert.Contains("3 kg", banana.SecondaryText)
@@ -52,10 +49,7 @@ Public Class ListTests
                         Assert.All(Items(list).OfType(Of SensePanelCheckboxItem), Sub(i) Assert.Equal(ItemStatus.Off, i.Status))
 
                         Tap(list, ItemNamed(list, "Milk"))
-                        AnswerWith(Function(f)
-                                       Field(Of TextBox)(f, "senseTextboxObject").Text = "Soy milk"
-                                       Return Press(f, "OK")
-                                   End Function)
+                        EditDialog("Soy milk")
                         Menu(frm, "MnuShopping_Edit").PerformClick()
                         Assert.Equal("Soy milk", CType(list.Item(3), SensePanelCheckboxItem).PrimaryText)
 

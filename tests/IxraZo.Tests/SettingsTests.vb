@@ -2,13 +2,6 @@ Imports System.IO
 
 Public Class SettingsTests
 
-    Private Shared Sub NumberBox(ByVal value As Integer)
-        AnswerWith(Function(f)
-                       AllControls(f).OfType(Of NumericUpDown).Single.Value = value
-                       Return Press(f, "OK")
-                   End Function)
-    End Sub
-
     <Fact>
     Public Sub SettingsGoToTheRegistryAndTheShopAndTheDisplayFollows()
         ResetSettings("FontSize", "10")

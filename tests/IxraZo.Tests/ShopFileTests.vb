@@ -16,11 +16,7 @@ Public Class ShopFileTests
 
                         AnswerInput("Market")
                         Answer("No", "OK")
-                        AnswerWith(Function(f)
-                                       If Not TypeOf f Is FrmSpdcdItem Then Return False
-                                       Field(Of TextBox)(f, "senseTextboxObject").Text = "Produce"
-                                       Return Press(f, "OK")
-                                   End Function)
+                        EditDialog("Produce")
                         frm.MnuShopping_new.PerformClick()
                         Assert.Equal("Market", MyShopNew.Name)
                         Assert.Equal({"Produce"}, MyShopNew.Rayons.Select(Function(r) r.Nom).ToArray)
