@@ -134,8 +134,8 @@ Public Class FrmSpdcdItem
     End Sub
 
     Private Sub FileSelect_FileorDirectory_Selected(ByVal FileOrDir As String, ByVal OutType As ctlFileSelect.FileOrDirectory) Handles FileSelect.FileorDirectory_Selected
-        ' Choosing a directory only closes the picker and leaves the picture unchanged.
-        If OutType <> ctlFileSelect.FileOrDirectory.DIRECTORY Then
+        ' Choosing a directory, or cancelling, only closes the picker and leaves the picture unchanged.
+        If OutType = ctlFileSelect.FileOrDirectory.FILE Then
             FileSelect.Close()
             FileSelect.Hide()
             UpdateImage(FileOrDir)

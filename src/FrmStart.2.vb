@@ -431,6 +431,7 @@ Partial Public Class FrmStart
                         Dim genPRIsPositive As DialogResult = SpdcdItmProperties(NewShop.PrToFind)
                         If genPRIsPositive = DialogResult.OK Then
                             UdpateSenseListItem(itm, senseListCtrl, False)
+                            senseTextToFind.Text = NewShop.PrToFind.Nom
                             find_FindIt(True)
                             ' The product just accepted in the properties dialog is taken to be
                             ' the first search result. It is checked and passed to

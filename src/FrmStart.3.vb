@@ -496,15 +496,15 @@ Partial Public Class FrmStart
         Me.Activate()
         If rep = DialogResult.OK Then
 
-            MyShopNew = NewMyShopNew
-            MyShopNew.NeedToSave = True
-            If System.IO.File.Exists(MyShopNew.SaveListPath & "\" & MyShopNew.Name & ".spdcd") Then
-                SenseMessageBox.Show(Translate("shop") & " " & MyShopNew.Name & " " & _
+            If System.IO.File.Exists(NewMyShopNew.SaveListPath & "\" & NewMyShopNew.Name & ".spdcd") Then
+                SenseMessageBox.Show(Translate("shop") & " " & NewMyShopNew.Name & " " & _
                                      Translate("already_exists") _
                     , Translate("already_exists"), _
                     SenseMessageBoxButtons.OK)
                 Exit Sub
             End If
+            MyShopNew = NewMyShopNew
+            MyShopNew.NeedToSave = True
             rep = SenseMessageBox.Show(Translate("AccessProperties"), _
                         Translate("Properties"), _
                         SenseMessageBoxButtons.YesNo)

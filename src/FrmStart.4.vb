@@ -194,8 +194,7 @@ Partial Public Class FrmStart
         MnuProductsCatalog_onLine_CheckMessages.Enabled = EnableMenu
         MnuProductsCatalog_onLine_Synchronise.Enabled = EnableMenu
         MnuProductsCatalog_onLine_ViewLists.Enabled = EnableMenu
-        ' The shopping-list Send menu item is also set from the catalogue menu.
-        MnuShoppingList_OnLine_SendToUser.Enabled = EnableMenu
+        MnuProductsCatalog_onLineSendToUser.Enabled = EnableMenu
 
 
         ' Synchronise also needs WebSync on the shop, but only when an account is configured.
@@ -289,7 +288,7 @@ Partial Public Class FrmStart
         '-------------------------------------------------------
         Dim SelectedSpdcdItem As SenseListControl.ISenseListItem = CurrentSelectedItem
 
-        If SelectedSpdcdItem.Tag Is Nothing Then Exit Sub
+        If SelectedSpdcdItem Is Nothing OrElse SelectedSpdcdItem.Tag Is Nothing Then Exit Sub
 
         If SelectedSpdcdItem.Tag.GetType Is GetType(ProdList) Then
 
@@ -436,7 +435,7 @@ Partial Public Class FrmStart
     End Sub
 
 
-    Private Sub MnuShoppingList_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuShoppingList.Popup
+    Private Sub MnuShoppingList_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuShoppingList.Popup, MenuItem8.Popup
 
         ' on teste :
         Dim EnableMenu As Boolean
@@ -583,6 +582,7 @@ Partial Public Class FrmStart
     Private Sub MnuSortManual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuSortManual.Click
 
         If MnuAlphaSort.Checked Then MnuAlphaSort.Checked = False
+        GetSetCreateRegistryKeyValue("alphaSort", MnuAlphaSort.Checked, REGKEYS.HKCU, "SoftWare\IxraZo", True)
 
         With Me
             .MnuSortManual.Checked = IIf(.MnuSortManual.Checked = True, False, True)

@@ -59,6 +59,7 @@ Public Module AppRun
     Public Sub Run(ByVal args As String(), ByVal steps As Action(Of FrmStart))
         failure = Nothing
         Dialogs.Clear()
+        MdlStart.CurrentSelectedItem = Nothing
         Dim started As Boolean = False
         Using timer As New Timer With {.Interval = 40}, answerer As Timer = NewAnswerer()
             AddHandler timer.Tick, Sub()
@@ -153,6 +154,11 @@ Public Module AppRun
         Dim t As Type = GetType(Control)
         t.GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {e})
         t.GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {e})
+    End Sub
+
+    ''' <summary>Opens a menu the way a tap on it does (its Popup event).</summary>
+    Public Sub Popup(ByVal menu As MenuItem)
+        GetType(MenuItem).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Clicks a control the way the mouse does.</summary>

@@ -87,21 +87,21 @@ Public Class CatalogTests
                         Tap(list, ItemNamed(list, "Fruits"), True)
                         Assert.Equal({"Apple", "Banana"}, Names(list))
                         frm.MnuBack.PerformClick()
-                        frm.MnuAlphaSort.PerformClick()
 
                         Tap(list, ItemNamed(list, "Dairy"), True)
-                        Assert.Equal({"Milk", "Cheese"}, Names(list))
+                        Assert.Equal({"Cheese", "Milk"}, Names(list))
                         Tap(list, list.Item(1))
                         frm.MnuSortManual.PerformClick()
+                        Assert.Equal("False", Setting("alphaSort"))
                         Dim marker As ctlMovingItem = Field(Of ctlMovingItem)(frm, "CtlMovingItem1")
                         Assert.True(marker.Visible)
                         Drag(marker, list, frm.PanelHeader, list.Item(1), list.Item(0))
-                        Assert.Equal({"Cheese", "Milk"}, Names(list))
+                        Assert.Equal({"Milk", "Cheese"}, Names(list))
                         frm.MnuStore_Save.PerformClick()
                     End Sub)
         Dim saved As NewShop = OpenShop(file)
         saved.Produits.Sort(AddressOf MdlStart.TriDesPr)
-        Assert.Equal({"Apple", "Banana", "Cheese", "Milk"}, saved.Produits.Select(Function(p) p.Nom).ToArray)
+        Assert.Equal({"Apple", "Banana", "Milk", "Cheese"}, saved.Produits.Select(Function(p) p.Nom).ToArray)
     End Sub
 
     ''' <summary>Drags the moving marker from one item to another and releases it.</summary>

@@ -69,6 +69,20 @@ Public Class ListTests
     End Sub
 
     <Fact>
+    Public Sub EditAndDeleteFollowTheSelectedLine()
+        ResetSettings("WebUserName", "alice", "WebPassword", "secret")
+        Run({MakeShop(NewFolder())}, Sub(frm)
+                                         frm.MnuShopping_Edit.PerformClick()
+                                         Popup(frm.MnuShoppingList)
+                                         Assert.False(frm.MnuShopping_Edit.Enabled)
+                                         Tap(frm.senseListCtrl, ItemNamed(frm.senseListCtrl, "Milk"))
+                                         Popup(frm.MenuItem8)
+                                         Assert.True(frm.MnuShopping_Edit.Enabled AndAlso frm.MnuShopping_Delete.Enabled)
+                                     End Sub)
+        Assert.Empty(Dialogs)
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuActsOnTheItemUnderThePointer()
         ResetSettings()
         Dim file As String = MakeShop(NewFolder())

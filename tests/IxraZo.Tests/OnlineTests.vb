@@ -103,6 +103,16 @@ Public Class OnlineTests
     End Sub
 
     <Fact>
+    Public Sub CatalogSendToUserNeedsAnAccount()
+        ResetSettings()
+        Run({MakeShop(NewFolder())}, Sub(frm)
+                                         frm.MnuShopping_SwitchToCatalog.PerformClick()
+                                         Popup(frm.MnuProductsCatalog)
+                                         Assert.False(frm.MnuProductsCatalog_onLineSendToUser.Enabled)
+                                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SendToUserLeavesTheShopInTheRecipientsMailbox()
         ResetSettings()
         Account("secret")

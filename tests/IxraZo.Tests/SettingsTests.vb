@@ -78,6 +78,13 @@ Public Class SettingsTests
                             Assert.Equal(Path.Combine(pictures, "pic.png"), GetImgSrcPath(banane))
 
                             edit(Function(f)
+                                     Click(f.PictureBoxImgItm)
+                                     Field(Of Button)(Field(Of ctlFileSelect)(f, "FileSelect"), "senseButtonCancel").PerformClick()
+                                     Return f.LabelBmpFilename.Text = "pic.png"
+                                 End Function)
+                            Assert.Equal("pic.png", banane.ImgSrc)
+
+                            edit(Function(f)
                                      Click(Field(Of Control)(f, "senseRadioControl2"))
                                      Return f.PictureBoxImgItm.Image Is Nothing
                                  End Function)

@@ -13,6 +13,7 @@ Public Class ShopFileTests
                         Answer("OK")
                         frm.MnuShopping_new.PerformClick()
                         Assert.Contains(Translate("already_exists"), Dialogs(1))
+                        Assert.Equal("Test", MyShopNew.Name)
 
                         AnswerInput("Market")
                         Answer("No", "OK")
