@@ -157,8 +157,8 @@ Public Module AppRun
     End Sub
 
     ''' <summary>Opens a menu the way a tap on it does (its Popup event).</summary>
-    Public Sub Popup(ByVal menu As MenuItem)
-        GetType(MenuItem).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
+    Public Sub Popup(ByVal menu As Menu)
+        menu.GetType.GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Clicks a control the way the mouse does.</summary>

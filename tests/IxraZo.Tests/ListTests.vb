@@ -90,8 +90,7 @@ Public Class ListTests
                         Dim list As SenseListControl = frm.senseListCtrl
                         Dim milk As SenseListControl.ISenseListItem = ItemNamed(list, "Milk")
                         Cursor.Position = list.PointToScreen(New Point(milk.ClientRectangle.X + 20, milk.ClientRectangle.Y + 10))
-                        Dim popup As Reflection.MethodInfo = GetType(FrmStart).GetMethod("ContextMnuItem_Popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                        popup.Invoke(frm, {frm.ContextMnuItem, EventArgs.Empty})
+                        Popup(frm.ContextMnuItem)
                         Assert.True(frm.ctxtMnuDel.Enabled)
                         frm.ctxtMnuDel.PerformClick()
                         Assert.Null(Line("Milk"))
