@@ -225,18 +225,19 @@ Public Class FrmSettings
                 .LabelText = Translate(InputData)
                 .Tag = strDescr
 
-                Dim oInstalledFonts As New InstalledFontCollection
+                Using oInstalledFonts As New InstalledFontCollection
 
-                ' The stored font is selected only on an exact name match with an installed
-                ' family. Otherwise no entry is selected.
-                For i As Int16 = 0 To oInstalledFonts.Families.Length - 1
-                    itm.Items.Add(New SensePanelComboItem.Item(oInstalledFonts.Families(i).Name, oInstalledFonts.Families(i).Name))
-                    ' set real value
-                    If strValue = oInstalledFonts.Families(i).Name Then
-                        itm.SelectedIndex = i
-                    End If
+                    ' The stored font is selected only on an exact name match with an installed
+                    ' family. Otherwise no entry is selected.
+                    For i As Int16 = 0 To oInstalledFonts.Families.Length - 1
+                        itm.Items.Add(New SensePanelComboItem.Item(oInstalledFonts.Families(i).Name, oInstalledFonts.Families(i).Name))
+                        ' set real value
+                        If strValue = oInstalledFonts.Families(i).Name Then
+                            itm.SelectedIndex = i
+                        End If
 
-                Next
+                    Next
+                End Using
 
             End With
             Return itm
@@ -273,8 +274,8 @@ Public Class FrmSettings
     Private Sub itm_OnClick_NumberChoose(Sender As Object)
         Dim itm As SensePanelItem = CType(Sender, SensePanelItem)
         Dim DataRefFromTag As String = CStr(itm.Tag)
-        ' An empty or non-numeric SecondaryText makes CInt throw before the box opens.
-        Dim curValue As Integer = CInt(itm.SecondaryText)
+        ' Val reads an empty SecondaryText (no value stored yet) as 0.
+        Dim curValue As Integer = CInt(Val(itm.SecondaryText))
         Dim aResult As Windows.Forms.DialogResult = DrawingCE.SenseAPIs.SenseNumericBox.Show(Translate("NewValue"), curValue)
         If aResult = Windows.Forms.DialogResult.OK Then
             itm.SecondaryText = CStr(curValue)

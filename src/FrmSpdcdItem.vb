@@ -149,7 +149,12 @@ Public Class FrmSpdcdItem
 
     Private Sub UpdateImage(ByVal fn As String)
         If File.Exists(fn) Then
-            PictureBoxImgItm.Image = New Bitmap(fn)
+            ' The picture shown is a copy and the previous one is released, so no file stays
+            ' locked.
+            Using picture As New Bitmap(fn)
+                If PictureBoxImgItm.Image IsNot Nothing Then PictureBoxImgItm.Image.Dispose()
+                PictureBoxImgItm.Image = New Bitmap(picture)
+            End Using
             Dim fi As New FileInfo(fn)
 
             ' Tag holds only the file name when the picture lies directly in BitmapDir, and the
@@ -288,7 +293,7 @@ Public Class FrmSpdcdItem
             Directory.CreateDirectory(path)
         End If
         'Step 3
-        WebDisplay("http://www.google.fr/m/images?mrestrict=xhtml&eosr=on&site=images&q=" & senseTextboxObject.Text)
+        WebDisplay("http://www.google.fr/m/images?mrestrict=xhtml&eosr=on&site=images&q=" & Uri.EscapeDataString(senseTextboxObject.Text))
         'restore previous registry value
         GetSetCreateRegistryKeyValue("Default", savinglocation, REGKEYS.HKCR, "systemfileassociations\image\shell\save\save location", True)
         'step 4

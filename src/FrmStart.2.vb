@@ -607,7 +607,7 @@ Partial Public Class FrmStart
         If CurrentSelectedItem Is Nothing Then
             Exit Sub
         End If
-        If CurrentSelectedItem.GetType IsNot GetType(ProdList) Then
+        If CurrentSelectedItem.Tag Is Nothing OrElse CurrentSelectedItem.Tag.GetType IsNot GetType(ProdList) Then
             Exit Sub
         End If
         export(True, senseListCtrl)

@@ -50,7 +50,7 @@ Partial Public Class FrmStart
                 If p.Recycle Then
                     If first_time Then
                         res = SenseMessageBox.Show(Translate("recycled_prod"), Translate("recurrent"), SenseMessageBoxButtons.YesNoCancel)
-                        If res = MsgBoxResult.Cancel Then
+                        If res <> MsgBoxResult.Yes Then
                             Exit For
                         End If
                         first_time = False
@@ -260,7 +260,7 @@ Partial Public Class FrmStart
                         Me.senseHeaderCtrl.Text = s
                         Dim res As DialogResult = SenseMessageBox.Show(s & "." & Translate("Read messages?"), "MailBox", SenseMessageBoxButtons.YesNo)
                         If res = DialogResult.Yes Then
-                            System.Diagnostics.Process.Start(PostUrl & "?user=" & UserName & "&pwd=" & Password & _
+                            System.Diagnostics.Process.Start(PostUrl & "?user=" & Uri.EscapeDataString(UserName) & "&pwd=" & Uri.EscapeDataString(Password) & _
                                                              "&action=display", "")
                         End If
                     Else
@@ -307,6 +307,7 @@ Partial Public Class FrmStart
         End If
 
         Dim ws As SyncRep = WebSyncDate()
+        If ws Is Nothing Then Exit Sub
         Dim comparValue As Int16 = ws.SyncDate.CompareTo(MyShopNew.LastWebSync)
         'comparValue below 0 means that the web file is older than the current web sync. So we upload the newest one.
         'comparValue 0 means that both the web file and web sync are the same, so we do nothing
@@ -331,8 +332,8 @@ Partial Public Class FrmStart
                     GetSetCreateRegistryKeyValue("SavePath", "", REGKEYS.HKCU, "SoftWare\IxraZo", False) _
                     & "\" & localFileName
                 Dim url As String = My.Resources.webAsp & "/DownloadSpdcd.aspx?file=session&file2dnl=" & _
-                ws.File & "&user=" & GetSetCreateRegistryKeyValue("WebUSerName", "", REGKEYS.HKCU, "SoftWare\IxraZo", False) & _
-                "&pwd=" & GetSetCreateRegistryKeyValue("WebPassword", "", REGKEYS.HKCU, "SoftWare\IxraZo", False)
+                ws.File & "&user=" & Uri.EscapeDataString(GetSetCreateRegistryKeyValue("WebUSerName", "", REGKEYS.HKCU, "SoftWare\IxraZo", False)) & _
+                "&pwd=" & Uri.EscapeDataString(GetSetCreateRegistryKeyValue("WebPassword", "", REGKEYS.HKCU, "SoftWare\IxraZo", False))
                 If Not DownloadFile(url, DestinationFile, Me.senseHeaderCtrl) Then
                     Exit Sub
                 Else
@@ -358,19 +359,20 @@ Partial Public Class FrmStart
             SenseColors.Header = Color.Green
             Me.senseHeaderCtrl.Text = Translate("synchronising")
             Dim WebSavedFile As String = Path.GetTempPath & "spdcd_sync"
-            Dim IsDownloaded As Boolean = DownloadFile(My.Resources.WebCheckSync & "?user=" & GetSetCreateRegistryKeyValue("WebUSerName", "", REGKEYS.HKCU, "SoftWare\IxraZo", False) & _
-                                                       "&name=" & MyShopNew.Name, WebSavedFile, Nothing)
-            Dim xmllector As System.IO.StreamReader = System.IO.File.OpenText(WebSavedFile)
+            Dim IsDownloaded As Boolean = DownloadFile(My.Resources.WebCheckSync & "?user=" & Uri.EscapeDataString(GetSetCreateRegistryKeyValue("WebUSerName", "", REGKEYS.HKCU, "SoftWare\IxraZo", False)) & _
+                                                       "&name=" & Uri.EscapeDataString(MyShopNew.Name), WebSavedFile, Nothing)
             Dim ws As New SyncRep
-            Dim dteSerializer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(SyncRep))
-            ws = CType(dteSerializer.Deserialize(xmllector), SyncRep)
-            xmllector.Close()
+            Using xmllector As System.IO.StreamReader = System.IO.File.OpenText(WebSavedFile)
+                Dim dteSerializer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(SyncRep))
+                ws = CType(dteSerializer.Deserialize(xmllector), SyncRep)
+            End Using
             File.Delete(WebSavedFile)
             Return ws
         Catch ex As Exception
             SenseColors.Header = Color.Red
             Me.senseHeaderCtrl.Text = Translate("synchronising") & " " & Translate("error")
-            Return New SyncRep
+            ' Nothing stops synchronise, which would otherwise upload over the web copy.
+            Return Nothing
 
         End Try
     End Function
@@ -406,7 +408,7 @@ Partial Public Class FrmStart
             SenseColors.Header = Color.Red
             Me.senseHeaderCtrl.Text = Translate("Username or password missing")
         Else
-            WebDisplay(My.Resources.WebList & "?user=" & UserName & "&pwd=" & Password)
+            WebDisplay(My.Resources.WebList & "?user=" & Uri.EscapeDataString(UserName) & "&pwd=" & Uri.EscapeDataString(Password))
         End If
     End Sub
 

@@ -21,8 +21,9 @@ Partial Public Class FrmStart
             Dim rep As DialogResult = SpdcdItmProperties(NewRayon)
             If rep = Windows.Forms.DialogResult.OK Then
                 ' An aisle whose key already exists is not added, but the catalogue is still
-                ' redisplayed.
-                If MyShopNew.GetRInColl(NewRayon.KeyRayon, MyShopNew) Is Nothing Then
+                ' redisplayed. SpdcdItmProperties has already added an aisle with a new name; it is
+                ' taken out and added again below, in its place.
+                If MyShopNew.Rayons.Remove(NewRayon) OrElse MyShopNew.GetRInColl(NewRayon.KeyRayon, MyShopNew) Is Nothing Then
 
                     ' With no current aisle the new one takes the last position, for example Ordre
                     ' 4 when the list shows 5 items. Otherwise it shares the current aisle's
@@ -452,9 +453,7 @@ Partial Public Class FrmStart
             .MnuShoppingList_OnLine_ViewLists.Enabled = EnableMenu
         End With
 
-        If Not EnableMenu Then Exit Sub
-
-        If MyShopNew.WebSync Then
+        If EnableMenu AndAlso MyShopNew.WebSync Then
             EnableMenu = True
         Else
             EnableMenu = False

@@ -46,10 +46,10 @@ Partial Public Class FrmStart
         If Not File.Exists(filename) Then Return False
 
         Patientez(True)
-        ' MyShopNew is replaced before Open, so after a failed open it holds this fresh NewShop,
-        ' not the previously opened shop.
-        MyShopNew = New NewShop
-        Dim openedShop As NewShop = MyShopNew.Open(filename, senseHeaderCtrl)
+        ' Open runs on a fresh NewShop, so after a failed open MyShopNew is still the previously
+        ' opened shop.
+        Dim ShopToOpen As New NewShop
+        Dim openedShop As NewShop = ShopToOpen.Open(filename, senseHeaderCtrl)
         ' The wait state is ended before the result is checked, so it also clears when Open
         ' returns Nothing.
         Patientez(False)

@@ -18,7 +18,7 @@ Public Class FrmWeb
 
         WebBrowser1.ScriptErrorsSuppressed = False
 
-        Me.ShowDialog()
+        NavigateTo = Me.ShowDialog()
 
         Me.DialogResult = Windows.Forms.DialogResult.OK
         

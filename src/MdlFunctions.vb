@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Net
+Imports System.Security.Cryptography
 Imports Microsoft.Win32
 
 ''' <summary>
@@ -20,6 +21,8 @@ Public Module MdlFunctions
     ''' Reading returns the stored value, or stores the given one when there is none; writing
     ''' stores the given value. "Default" names the key's default value. Names match whatever
     ''' their case, as in the Windows registry.
+    ''' The web password is stored encrypted for the current user; a value stored in clear text
+    ''' reads as it is.
     ''' </summary>
     Public Function GetSetCreateRegistryKeyValue(ByVal name As String, ByVal value As Object, ByVal root As REGKEYS, ByVal subkey As String, Optional ByVal write As Boolean = False) As String
         Dim hive As RegistryKey = If(root = REGKEYS.HKCR, Registry.ClassesRoot, Registry.CurrentUser)
@@ -31,11 +34,27 @@ Public Module MdlFunctions
             Dim current As Object = key.GetValue(name)
             If write OrElse current Is Nothing Then
                 Dim text As String = If(CStr(value), "")
-                key.SetValue(name, text)
+                key.SetValue(name, If(IsSecret(name), Protect(text), text))
                 Return text
             End If
-            Return CStr(current)
+            Return If(IsSecret(name), Unprotect(CStr(current)), CStr(current))
         End Using
+    End Function
+
+    Private Function IsSecret(ByVal name As String) As Boolean
+        Return String.Compare(name, "WebPassword", True) = 0
+    End Function
+
+    Private Function Protect(ByVal text As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(Global.System.Text.Encoding.UTF8.GetBytes(text), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    Private Function Unprotect(ByVal stored As String) As String
+        Try
+            Return Global.System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(stored), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is CryptographicException
+            Return stored
+        End Try
     End Function
 
     Public Function Translate(ByVal key As String) As String

@@ -184,17 +184,18 @@ Public Class NewShop
             End If
             wshop.ListVersionGen = GetVersion.ToString
             ' Object references are cleared before serializing, and LinkObjects restores them from
-            ' the keys after writing, so that call must stay after Serialize.
+            ' the keys after writing, so that call must stay after Serialize. A failed save
+            ' restores them too.
             For Each pl As ProdList In wshop.Prodlst
                 pl.Produit = Nothing
             Next
             For Each pr As Produit In wshop.Produits
                 pr.Rayon = Nothing
             Next
-            Dim myfilestream As System.IO.FileStream = New System.IO.FileStream(IOfile, IO.FileMode.Create)
-            Dim serializer As Xml.Serialization.XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(NewShop))
-            serializer.Serialize(myfilestream, wshop)
-            myfilestream.Close()
+            Using myfilestream As System.IO.FileStream = New System.IO.FileStream(IOfile, IO.FileMode.Create)
+                Dim serializer As Xml.Serialization.XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(NewShop))
+                serializer.Serialize(myfilestream, wshop)
+            End Using
             ' pFilePath is set on this instance, not on wshop, even for an export.
             pFilePath = IOfile
             LinkObjects(wshop, , , )
@@ -207,6 +208,7 @@ Public Class NewShop
             Return True
         Catch ex As Exception
             If Not IhmControl Is Nothing Then StedySoft.SenseSDK.DrawingCE.SenseColors.Header = Drawing.Color.Red : IhmControl.Text = "Error Save()"
+            LinkObjects(If(ForExport, xShop, Shop), , , )
             MsgBox(Translate("save_failed"), 48)
             Return False
         End Try
@@ -235,11 +237,11 @@ Public Class NewShop
             Dim ftime As Long
             If IO.File.Exists(IOfile) Then
                 itime = Environment.TickCount
-                Dim myfilestream As System.IO.FileStream = New System.IO.FileStream(IOfile, IO.FileMode.Open)
+                Using myfilestream As System.IO.FileStream = New System.IO.FileStream(IOfile, IO.FileMode.Open)
 
-                Dim serializer As Xml.Serialization.XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(NewShop))
-                result = CType(serializer.Deserialize(myfilestream), NewShop)
-                myfilestream.Close()
+                    Dim serializer As Xml.Serialization.XmlSerializer = New Xml.Serialization.XmlSerializer(GetType(NewShop))
+                    result = CType(serializer.Deserialize(myfilestream), NewShop)
+                End Using
                 ftime = Environment.TickCount
             End If
 

@@ -428,9 +428,9 @@ Friend Class SenseTools
                 Lst.Update()
                 Return CType(Itm2, ISenseListItem)
             Else
-                Lst.ScrollIntoView(CType(Itm1, ISenseListItem))
+                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
                 Lst.Update()
-                Return CType(Itm1, ISenseListItem)
+                Return CType(Itm2, ISenseListItem)
             End If
 
 
@@ -491,9 +491,9 @@ Friend Class SenseTools
                 Lst.Update()
                 Return CType(Itm2, ISenseListItem)
             Else
-                Lst.ScrollIntoView(CType(Itm1, ISenseListItem))
+                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
                 Lst.Update()
-                Return CType(Itm1, ISenseListItem)
+                Return CType(Itm2, ISenseListItem)
             End If
         End If
     End Function

@@ -129,7 +129,7 @@ Public Class ctlFileSelect
             ' An empty filter list accepts every file.
             If pFileExt.Count = 0 Then
                 GoodExt = True
-            ElseIf pFileExt.Find(AddressOf FindExt) = _files.Extension Then
+            ElseIf pFileExt.Find(AddressOf FindExt) IsNot Nothing Then
                 GoodExt = True
             Else
                 GoodExt = False
@@ -170,7 +170,7 @@ Public Class ctlFileSelect
     End Function
 
     Private Function FindExt(ByVal fileExt As String) As Boolean
-        Return fileExt = ExtToFind
+        Return String.Compare(fileExt, ExtToFind, True) = 0
     End Function
     Private Function populateFolder(ByVal myDir As String) As Boolean
         Dim retval As Boolean
@@ -256,8 +256,9 @@ Public Class ctlFileSelect
         Dim m As StedySoft.SenseSDK.SensePanelMoreItem = CType(Sender, StedySoft.SenseSDK.SensePanelMoreItem)
 
         ' The list is refilled for the tapped folder only while the item has no children of its
-        ' own.
+        ' own; the folder's entries replace the current ones, as for "..".
         If (m.Children.Count = 0) Then
+            senseFileList.Clear()
             populateFolder(CStr(m.Tag))
             If pFileOrDirectorySelect = FileOrDirectory.FILE Then populateFiles(CStr(m.Tag))
         End If

@@ -60,10 +60,9 @@ Partial Public Class ctlMovingItem
             pPanelHeader = Value
         End Set
     End Property
-    Private Sub ctlMovingItem_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove, MyBase.MouseMove, Me.MouseMove, PictureBox2.MouseMove
-        ' Static keeps OldY across calls and across drags, so -1 only marks the very first
-        ' move.
-        Static OldY As Int16 = -1
+    ' OldY is reset to -1 by InitMoving, so -1 marks the first move of each drag.
+    Private OldY As Int16 = -1
+    Private Sub ctlMovingItem_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove, Me.MouseMove, PictureBox2.MouseMove
         Dim PointClick As New Point(e.X, e.Y)
         Dim PointItem As Point
         Dim PointPanel As Point
@@ -76,14 +75,14 @@ Partial Public Class ctlMovingItem
         Dim FirstItemIndex As Int16 = 0
         Dim LastItemIndex As Int16 = 0
         Dim StepItem As Int16 = 0
-        ' Direction comes from the last Y, and the scan starts at the selected item's index,
+        ' Direction comes from the last Y, and the scan starts at the item under the marker (Tag),
         ' walking toward the end or the start.
         If PointItem.Y > OldY Then 'Wir gehen nach unten 
-            FirstItemIndex = MdlStart.CurrentSelectedItem.Index
+            FirstItemIndex = CType(Me.Tag, SenseListControl.ISenseListItem).Index
             LastItemIndex = senseListCtrl.Count - 1
             StepItem = 1
         ElseIf PointItem.Y < OldY Then 'Wir gehen nach oben
-            FirstItemIndex = MdlStart.CurrentSelectedItem.Index
+            FirstItemIndex = CType(Me.Tag, SenseListControl.ISenseListItem).Index
             LastItemIndex = 0
             StepItem = -1
 
@@ -108,7 +107,7 @@ Partial Public Class ctlMovingItem
 
     End Sub
 
-    Private Sub ctlMovingItem_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp, MyBase.MouseUp, Me.MouseUp, PictureBox1.MouseUp
+    Private Sub ctlMovingItem_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp, Me.MouseUp, PictureBox1.MouseUp
         Dim movedItem As SenseListControl.ISenseListItem = MdlStart.CurrentSelectedItem
         movedItem = SenseTools.ItemMove(movedItem, CType(Me.Tag, SenseListControl.ISenseListItem), senseListCtrl)
         ' Hide before raising the event so handlers see the marker gone.
@@ -118,6 +117,7 @@ Partial Public Class ctlMovingItem
     End Sub
 
     Public Sub InitMoving(ByVal Start As Boolean)
+        OldY = -1
         If Start Then
             ' With an empty list the marker is not shown and Tag is unchanged.
             If senseListCtrl.Count = 0 Then Exit Sub
@@ -161,8 +161,8 @@ Partial Public Class ctlMovingItem
 
                 Dim sItem As SensePanelMoreItem = MdlStart.CurrentSelectedItem
 
-                ' Label2 keeps its previous text for this item type.
                 .Label1.Text = sItem.PrimaryText
+                .Label2.Text = sItem.SecondaryText
 
             End If
         End With

@@ -42,6 +42,9 @@ Public Class CatalogTests
                         frm.MnuAdd.PerformClick()
                         Assert.Contains("Bakery", Names(list))
                         Assert.Single(MyShopNew.Rayons, Function(r) r.Nom = "Bakery")
+                        EditDialog("Frozen")
+                        frm.MnuAdd.PerformClick()
+                        Assert.Equal({"Fruits", "Dairy", "Bakery", "Frozen"}, Names(list))
 
                         Tap(list, ItemNamed(list, "Bakery"), True)
                         EditDialog("Bread", "2.5")
@@ -72,7 +75,7 @@ Public Class CatalogTests
                         Assert.DoesNotContain(MyShopNew.Prodlst, Function(l) l.Produit.Nom = "Milk")
                         Answer("No")
                     End Sub)
-        Assert.Contains(Translate("rayon_del_text"), Dialogs(4))
+        Assert.Contains(Translate("rayon_del_text"), Dialogs(5))
     End Sub
 
     <Fact>
@@ -97,18 +100,32 @@ Public Class CatalogTests
                         Assert.True(marker.Visible)
                         Drag(marker, list, frm.PanelHeader, list.Item(1), list.Item(0))
                         Assert.Equal({"Milk", "Cheese"}, Names(list))
+                        Tap(list, list.Item(1))
+                        For n As Integer = 1 To 2
+                            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Field(Of Control)(frm, "senseButtonUp"), {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                        Next
+                        Assert.Equal({"Cheese", "Milk"}, Names(list))
+
+                        EditDialog("Yogurt")
+                        frm.MnuAdd.PerformClick()
+                        Tap(list, list.Item(0))
+                        Drag(marker, list, frm.PanelHeader, list.Item(0), list.Item(2), list.Item(1))
+                        Assert.Equal({"Milk", "Cheese", "Yogurt"}, Names(list))
+                        Tap(list, list.Item(2))
+                        Drag(marker, list, frm.PanelHeader, list.Item(2), list.Item(0), list.Item(1))
+                        Assert.Equal({"Milk", "Yogurt", "Cheese"}, Names(list))
                         frm.MnuStore_Save.PerformClick()
                     End Sub)
         Dim saved As NewShop = OpenShop(file)
         saved.Produits.Sort(AddressOf MdlStart.TriDesPr)
-        Assert.Equal({"Apple", "Banana", "Milk", "Cheese"}, saved.Produits.Select(Function(p) p.Nom).ToArray)
+        Assert.Equal({"Apple", "Banana", "Milk", "Yogurt", "Cheese"}, saved.Produits.Select(Function(p) p.Nom).ToArray)
     End Sub
 
-    ''' <summary>Drags the moving marker from one item to another and releases it.</summary>
-    Private Shared Sub Drag(ByVal marker As ctlMovingItem, ByVal list As SenseListControl, ByVal header As Panel, ByVal source As SenseListControl.ISenseListItem, ByVal target As SenseListControl.ISenseListItem)
+    ''' <summary>Drags the moving marker from one item over the others given and releases it.</summary>
+    Private Shared Sub Drag(ByVal marker As ctlMovingItem, ByVal list As SenseListControl, ByVal header As Panel, ByVal source As SenseListControl.ISenseListItem, ParamArray path As SenseListControl.ISenseListItem())
         Dim move As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim up As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each item As SenseListControl.ISenseListItem In {source, target}
+        For Each item As SenseListControl.ISenseListItem In {source}.Concat(path)
             Dim screenY As Integer = list.PointToScreen(item.ClientRectangle.Location).Y - header.Height + item.Height \ 2 + source.Height
             move.Invoke(marker, {New MouseEventArgs(MouseButtons.Left, 0, 10, screenY - marker.PointToScreen(Point.Empty).Y, 0)})
         Next

@@ -62,6 +62,9 @@ Public Class ListTests
                         Menu(frm, "MnuShopping_ResetList").PerformClick()
                         Assert.Equal({"Soy milk"}, MyShopNew.Prodlst.Select(Function(l) l.Produit.Nom).ToArray)
                         Assert.Equal(MyShopNew.Produits.First(Function(p) p.Nom = "Soy milk").QuantiteBase.ToString, MyShopNew.Prodlst(0).Qte)
+                        Answer("Yes", "No")
+                        Menu(frm, "MnuShopping_ResetList").PerformClick()
+                        Assert.Empty(MyShopNew.Prodlst)
                         Answer("No")
                     End Sub)
         Assert.Contains(Translate("reset_list"), Dialogs(1))
@@ -70,7 +73,7 @@ Public Class ListTests
 
     <Fact>
     Public Sub EditAndDeleteFollowTheSelectedLine()
-        ResetSettings("WebUserName", "alice", "WebPassword", "secret")
+        ResetSettings()
         Run({MakeShop(NewFolder())}, Sub(frm)
                                          frm.MnuShopping_Edit.PerformClick()
                                          Popup(frm.MnuShoppingList)

@@ -9,7 +9,7 @@ Public Class ServerFixture
     Private ReadOnly server As Process
 
     Public Sub New()
-        File.WriteAllText(Path.Combine(Data, "users.txt"), "alice:secret" & vbLf & "bob:pw" & vbLf)
+        File.WriteAllText(Path.Combine(Data, "users.txt"), "alice:s&cret" & vbLf & "bob:pw" & vbLf)
         Dim exe As String = Path.Combine(Path.GetDirectoryName(GetType(ServerFixture).Assembly.Location), "ShopServer.exe")
         server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ 8765 """ & Data & """") With {.UseShellExecute = False})
         For attempt As Integer = 1 To 100
@@ -64,7 +64,7 @@ Public Class OnlineTests
                                          Assert.Contains("wrong password", Header(frm))
                                          Assert.Equal(Color.Red, DrawingCE.SenseColors.Header)
 
-                                         Account("secret")
+                                         Account("s&cret")
                                          GetSetCreateRegistryKeyValue("AskForOnline", True, REGKEYS.HKCU, SettingsKey, True)
                                          Answer("Yes", "No")
                                          frm.MnuShoppingList_OnLine_CheckMessages.PerformClick()
@@ -77,7 +77,7 @@ Public Class OnlineTests
     <Fact>
     Public Sub SynchroniseUploadsAnOlderWebCopySkipsAnEqualOneAndDownloadsANewerOne()
         ResetSettings()
-        Account("secret")
+        Account("s&cret")
         Dim shops As String = server.UserFolder("alice", "shops")
         Run({MakeShop(NewFolder(), "Synced")}, Sub(frm)
                                                    frm.MnuShopping_Save.PerformClick()
@@ -97,6 +97,11 @@ Public Class OnlineTests
                                                    frm.MnuShoppingList_OnLine_Synchronise.PerformClick()
                                                    Assert.Empty(MyShopNew.Prodlst)
                                                    Assert.True(File.Exists(Path.Combine(Setting("SavePath"), "Synced.spdcd")))
+
+                                                   File.WriteAllText(Path.Combine(shops, "Synced.date"), "unknown")
+                                                   frm.MnuShoppingList_OnLine_Synchronise.PerformClick()
+                                                   Assert.Equal(Translate("synchronising") & " " & Translate("error"), Header(frm))
+                                                   Assert.Equal("unknown", File.ReadAllText(Path.Combine(shops, "Synced.date")))
                                                End Sub)
         Assert.Contains("Synced saved", Dialogs(0))
         Assert.Contains(Translate("DownloadWebSyncFile"), Dialogs(1))
@@ -115,7 +120,7 @@ Public Class OnlineTests
     <Fact>
     Public Sub SendToUserLeavesTheShopInTheRecipientsMailbox()
         ResetSettings()
-        Account("secret")
+        Account("s&cret")
         Run({MakeShop(NewFolder(), "Party")}, Sub(frm)
                                                   AnswerInput("bob")
                                                   Answer("OK")
@@ -153,7 +158,7 @@ Public Class OnlineTests
     <Fact>
     Public Sub ViewListsOpensTheWebViewOnTheUsersListsPage()
         ResetSettings()
-        Account("secret")
+        Account("s&cret")
         Dim opened As Boolean = False
         Run({MakeShop(NewFolder(), "Weekly")}, Sub(frm)
                                                    frm.MnuShopping_Save.PerformClick()
@@ -168,7 +173,7 @@ Public Class OnlineTests
                                                End Sub)
         Assert.True(opened)
         Using client As New WebClient
-            Assert.Contains("Weekly", client.DownloadString(Global.IxraZo.My.Resources.WebList & "?user=alice&pwd=secret"))
+            Assert.Contains("Weekly", client.DownloadString(Global.IxraZo.My.Resources.WebList & "?user=alice&pwd=s%26cret"))
         End Using
     End Sub
 

@@ -44,7 +44,8 @@ Public Class SettingsTests
         Assert.Equal("12", Setting("FontSize"))
         Assert.Equal(Path.Combine(savePath, "sub"), Setting("SavePath"))
         Assert.Equal("alice", Setting("WebUserName"))
-        Assert.Equal("secret", Setting("WebPassword"))
+        Assert.NotEqual("secret", Setting("WebPassword"))
+        Assert.Equal("secret", GetSetCreateRegistryKeyValue("WebPassword", "", REGKEYS.HKCU, SettingsKey))
         Assert.Equal("True", Setting("MsgChecking"))
     End Sub
 

@@ -37,6 +37,7 @@ Public Class ShopFileTests
         Dim first As String = MakeShop(folder, "First")
         MakeShop(folder, "Second")
         File.WriteAllText(Path.Combine(folder, "notes.txt"), "not a shop")
+        File.WriteAllText(Path.Combine(folder, "Broken.spdcd"), "not a shop")
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         Run({first}, Sub(frm)
                          Dim list As SenseListControl = frm.senseListCtrl
@@ -47,8 +48,8 @@ Public Class ShopFileTests
 
                          Dim picker As ctlFileSelect = Field(Of ctlFileSelect)(frm, "FileSelect")
                          Dim files As SenseListControl = Field(Of SenseListControl)(picker, "senseFileList")
-                         Assert.Equal({"..", "sub", "First.spdcd", "Second.spdcd"}, Items(files).Select(Function(i) CType(i, SensePanelItemBase).PrimaryText).ToArray)
-                         Tap(files, files.Item(3))
+                         Assert.Equal({"..", "sub", "Broken.spdcd", "First.spdcd", "Second.spdcd"}, Items(files).Select(Function(i) CType(i, SensePanelItemBase).PrimaryText).ToArray)
+                         Tap(files, files.Item(4))
                          Assert.False(picker.Visible)
                          Assert.Equal("Second", MyShopNew.Name)
                          Assert.Same(Field(Of MainMenu)(frm, "MainMenuShoppingList"), frm.Menu)
@@ -58,6 +59,19 @@ Public Class ShopFileTests
                          Press(frm, "Cancel")
                          Assert.Equal("Second", MyShopNew.Name)
                          Assert.Same(Field(Of MainMenu)(frm, "MainMenuShoppingList"), frm.Menu)
+
+                         Answer("OK")
+                         frm.MnuShopping_open.PerformClick()
+                         files = Field(Of SenseListControl)(Field(Of ctlFileSelect)(frm, "FileSelect"), "senseFileList")
+                         Tap(files, files.Item(2))
+                         Assert.Equal("Second", MyShopNew.Name)
+                         Assert.Equal(2, MyShopNew.Prodlst.Count)
+
+                         Directory.Delete(folder, True)
+                         Answer("OK", "OK", "No")
+                         frm.MnuStore_Save.PerformClick()
+                         Assert.All(MyShopNew.Prodlst, Sub(l) Assert.NotNull(l.Produit))
+                         Assert.All(MyShopNew.Produits, Sub(p) Assert.NotNull(p.Rayon))
                      End Sub)
         Assert.Contains(Translate("save"), Dialogs(0))
         Assert.Equal(Path.Combine(folder, "Second.spdcd"), Setting("LastOpenedMag"))
