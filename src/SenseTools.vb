@@ -423,15 +423,10 @@ Friend Class SenseTools
             End With
 
 
-            If Direction = Sens.BAS Then
-                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
-                Lst.Update()
-                Return CType(Itm2, ISenseListItem)
-            Else
-                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
-                Lst.Update()
-                Return CType(Itm2, ISenseListItem)
-            End If
+            ' Itm2 now holds the moved entry, in either direction.
+            Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
+            Lst.Update()
+            Return CType(Itm2, ISenseListItem)
 
 
         ElseIf itm.GetType Is GetType(SensePanelMoreItem) Then
@@ -486,15 +481,10 @@ Friend Class SenseTools
                 .Children = tmpItm.Children
 
             End With
-            If Direction = Sens.BAS Then
-                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
-                Lst.Update()
-                Return CType(Itm2, ISenseListItem)
-            Else
-                Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
-                Lst.Update()
-                Return CType(Itm2, ISenseListItem)
-            End If
+            ' Itm2 now holds the moved entry, in either direction.
+            Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
+            Lst.Update()
+            Return CType(Itm2, ISenseListItem)
         End If
     End Function
 
