@@ -250,7 +250,6 @@ Public Class FrmSettings
 
     Private Sub itm_OnClick_folderChoose(Sender As Object)
         Dim itm As SensePanelItem = CType(Sender, SensePanelItem)
-        Dim DataRefFromTag As String = CStr(itm.Tag)
         Dim CurFolder As String = itm.SecondaryText
 
         ' Hide search
@@ -273,7 +272,6 @@ Public Class FrmSettings
 
     Private Sub itm_OnClick_NumberChoose(Sender As Object)
         Dim itm As SensePanelItem = CType(Sender, SensePanelItem)
-        Dim DataRefFromTag As String = CStr(itm.Tag)
         ' Val reads an empty SecondaryText (no value stored yet) as 0.
         Dim curValue As Integer = CInt(Val(itm.SecondaryText))
         Dim aResult As Windows.Forms.DialogResult = DrawingCE.SenseAPIs.SenseNumericBox.Show(Translate("NewValue"), curValue)
@@ -363,7 +361,7 @@ Public Class FrmSettings
                 ' Find items
                 Dim itmdata As Object
                 For i As Int16 = 0 To itmList.Children.Count - 1
-                    Dim itmSub As SenseListControl.ISenseListItem = CType(itmList.Children(i), SenseListControl.ISenseListItem)
+                    Dim itmSub As SenseListControl.ISenseListItem = itmList.Children(i)
                     If itmSub.GetType Is GetType(SensePanelTextboxItem) Then
                         Dim itmText As SensePanelTextboxItem = CType(itmSub, SensePanelTextboxItem)
                         itmdata = itmText.Text

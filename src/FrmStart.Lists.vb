@@ -89,7 +89,7 @@ Partial Public Class FrmStart
                     senseListCtrl.AddItem(itm)
                 ElseIf What = Spdcd_Type_Liste.SHOPPING_LIST Then
                     If MyShopNew.FilteredView Then
-                        If Not CType(NewProdList, ProdList).isBought Then
+                        If Not NewProdList.isBought Then
                             senseListCtrl.AddItem(itm)
                         End If
                     Else
@@ -102,7 +102,7 @@ Partial Public Class FrmStart
                 MustBeAdded = True
             ElseIf What = Spdcd_Type_Liste.SHOPPING_LIST Then
                 'Determine if we want or not to add an elem based in the bought flag
-                If MyShopNew.FilteredView And Not CType(NewProdList, ProdList).isBought Then
+                If MyShopNew.FilteredView And Not NewProdList.isBought Then
                     MustBeAdded = True
                 Else
                     If Not MyShopNew.FilteredView Then
@@ -252,7 +252,7 @@ Partial Public Class FrmStart
         ' opening rebuilds them from the current catalog and Prodlst.
         If myitm.Children.Count = 0 Then
             'On remplis sa liste
-            If CType(myitm.Tag, Object).GetType Is GetType(Rayon) Then
+            If myitm.Tag.GetType Is GetType(Rayon) Then
                 Dim parentRay As Rayon = CType(myitm.Tag, Rayon)
                 CurrentRayon = parentRay
                 If GetSetCreateRegistryKeyValue("alphaSort", CStr(False), REGKEYS.HKCU, "SoftWare\IxraZo", False) Then
@@ -276,7 +276,7 @@ Partial Public Class FrmStart
                     End If
                 Next
 
-            ElseIf CType(myitm.Tag, Object).GetType Is GetType(ProdList) Then
+            ElseIf myitm.Tag.GetType Is GetType(ProdList) Then
 
             End If
         End If
@@ -366,10 +366,10 @@ Partial Public Class FrmStart
             Case Spdcd_Type_Liste.SEARCH
                 Dim PL As ProdList
                 Dim pr As Produit
-                If CType(checkitm.Tag, Object).GetType Is GetType(ProdList) Then
+                If checkitm.Tag.GetType Is GetType(ProdList) Then
                     PL = CType(checkitm.Tag, ProdList)
                     myPr = PL.Produit
-                ElseIf CType(checkitm.Tag, Object).GetType Is GetType(Produit) Then
+                ElseIf checkitm.Tag.GetType Is GetType(Produit) Then
                     pr = CType(checkitm.Tag, Produit)
                     myPr = pr
                 End If
@@ -419,9 +419,9 @@ Partial Public Class FrmStart
         Dim itm As SenseListControl.ISenseListItem = CType(Sender, SenseListControl.ISenseListItem)
         'Test if already tapped 
         If Not (itm.Tag Is Nothing) AndAlso Not (Me.PreviousSelectedItem Is Nothing) AndAlso (itm.Tag Is Me.PreviousSelectedItem.Tag Or ListContext = Spdcd_Type_Liste.SEARCH) Then
-            If CType(itm.Tag, Object).GetType Is GetType(ProdList) Then
+            If itm.Tag.GetType Is GetType(ProdList) Then
                 EditQty(CType(itm.Tag, ProdList), itm)
-            ElseIf CType(itm.Tag, Object).GetType Is GetType(Produit) Then
+            ElseIf itm.Tag.GetType Is GetType(Produit) Then
                 NewShop.PrToFind = CType(itm.Tag, Produit)
                 Dim PL As ProdList = MyShopNew.Prodlst.Find(AddressOf NewShop.FindPlGivenPr)
                 If PL Is Nothing Then
@@ -439,7 +439,7 @@ Partial Public Class FrmStart
                             Dim t As SensePanelCheckboxItem = CType(senseListCtrl.Item(0), SensePanelCheckboxItem)
                             t.Status = ItemStatus.Opened
 
-                            itm_OnStatusChanged(CType(t, Object), ItemStatus.Opened)
+                            itm_OnStatusChanged(t, ItemStatus.Opened)
                         End If
                     Else
                         ' In manual sort mode a second tap does not open the properties dialog.
@@ -454,7 +454,7 @@ Partial Public Class FrmStart
                 End If
                 ' Returning here skips SelectedItem, so a second tap never moves the selection.
                 Exit Sub
-            ElseIf CType(itm.Tag, Object).GetType Is GetType(Rayon) Then
+            ElseIf itm.Tag.GetType Is GetType(Rayon) Then
                 If Not MnuSortManual.Checked Then
                     SpdcdItmProperties(itm.Tag)
                     UdpateSenseListItem(itm, senseListCtrl, False)

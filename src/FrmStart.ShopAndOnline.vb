@@ -82,7 +82,7 @@ Partial Public Class FrmStart
 
     Private Sub MnuDelItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuShopping_Delete.Click
         If CurrentSelectedItem Is Nothing Then Exit Sub
-        Dim t As Type = CType(CurrentSelectedItem.Tag, Object).GetType
+        Dim t As Type = CurrentSelectedItem.Tag.GetType
         If Not (t Is GetType(ProdList)) Then Exit Sub
         Dim prodTodelete As ProdList = CType(CurrentSelectedItem.Tag, ProdList)
         Dim rayon As Rayon = prodTodelete.Produit.Rayon

@@ -89,10 +89,8 @@ Public Class NewShop
     End Sub
 
     Public Function DefaultwindowSize() As Size
-        Dim result As Size
         Dim bounds As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
-        result = New Size(bounds.Width, System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)
-        Return result
+        Return New Size(bounds.Width, System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)
     End Function
 #End Region
 

@@ -334,33 +334,31 @@ Friend Class SenseTools
 
         If Item1.GetType Is GetType(SensePanelCheckboxItem) Then
             Dim c As Int16
-            Dim Itm As ISenseListItem = Nothing
-            If CType(Direction, Sens) = Sens.BAS Then
+            If Direction = Sens.BAS Then
                 For c = loldost To lnewost - 1
-                    Itm = ItemMove(CType(Lst.Item(c), ISenseListItem), CType(Lst.Item(c + 1), ISenseListItem), True)
+                    ItemMove(Lst.Item(c), Lst.Item(c + 1), True)
                 Next
-                Return CType(Lst(lnewost), ISenseListItem)
-            ElseIf CType(Direction, Sens) = Sens.HAUT Then
+                Return Lst(lnewost)
+            ElseIf Direction = Sens.HAUT Then
                 ' Step -1 is required here, because the loop counts down from the higher index.
                 For c = loldost To lnewost + 1 Step -1
-                    Itm = ItemMove(CType(Lst.Item(c), ISenseListItem), CType(Lst.Item(c - 1), ISenseListItem), True)
+                    ItemMove(Lst.Item(c), Lst.Item(c - 1), True)
                 Next
-                Return CType(Lst(lnewost), ISenseListItem)
+                Return Lst(lnewost)
             End If
 
         ElseIf Item1.GetType Is GetType(SensePanelMoreItem) Then
             Dim c As Int16
-            Dim Itm As ISenseListItem = Nothing
-            If CType(Direction, Sens) = Sens.BAS Then
+            If Direction = Sens.BAS Then
                 For c = loldost To lnewost - 1
-                    Itm = ItemMove(CType(Lst.Item(c), ISenseListItem), CType(Lst.Item(c + 1), ISenseListItem), True)
+                    ItemMove(Lst.Item(c), Lst.Item(c + 1), True)
                 Next
-                Return CType(Lst(lnewost), ISenseListItem)
-            ElseIf CType(Direction, Sens) = Sens.HAUT Then
+                Return Lst(lnewost)
+            ElseIf Direction = Sens.HAUT Then
                 For c = loldost To lnewost + 1 Step -1
-                    Itm = ItemMove(CType(Lst.Item(c), ISenseListItem), CType(Lst.Item(c - 1), ISenseListItem), True)
+                    ItemMove(Lst.Item(c), Lst.Item(c - 1), True)
                 Next
-                Return CType(Lst(lnewost), ISenseListItem)
+                Return Lst(lnewost)
             End If
         End If
         Return Nothing
@@ -424,9 +422,9 @@ Friend Class SenseTools
 
 
             ' Itm2 now holds the moved entry, in either direction.
-            Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
+            Lst.ScrollIntoView(Itm2)
             Lst.Update()
-            Return CType(Itm2, ISenseListItem)
+            Return Itm2
 
 
         ElseIf itm.GetType Is GetType(SensePanelMoreItem) Then
@@ -482,9 +480,9 @@ Friend Class SenseTools
 
             End With
             ' Itm2 now holds the moved entry, in either direction.
-            Lst.ScrollIntoView(CType(Itm2, ISenseListItem))
+            Lst.ScrollIntoView(Itm2)
             Lst.Update()
-            Return CType(Itm2, ISenseListItem)
+            Return Itm2
         End If
     End Function
 
@@ -496,7 +494,7 @@ Friend Class SenseTools
     Public Shared Function GetItemAtPoint(ByVal pt As Point, ByVal Lst As SenseListControl, ByVal pnlHeader As Panel) As ISenseListItem
 
         For c As Int16 = 0 To Lst.Count - 1
-            Dim item As ISenseListItem = CType(Lst.Item(c), ISenseListItem)
+            Dim item As ISenseListItem = Lst.Item(c)
             Dim pLocation As Point = ItemLocation(item, Lst, pnlHeader)
             If pt.X >= pLocation.X And pt.X <= pLocation.X + item.Width And (pt.Y >= pLocation.Y And pt.Y <= pLocation.Y + item.Height) Then
                 Return item

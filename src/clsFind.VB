@@ -43,8 +43,7 @@ Partial Public Class clsFind
             Dim TheProdlst As ProdList = CType(TheItm.Tag, ProdList)
             TheProd = TheProdlst.Produit
         ElseIf TheItm.Tag.GetType Is GetType(Produit) Then
-            Dim tmpProd As Produit = CType(TheItm.Tag, Produit)
-            TheProd = tmpProd
+            TheProd = CType(TheItm.Tag, Produit)
         End If
         If Status = ItemStatus.On Then
             RaiseEvent CtrlAddToList(TheProd)
