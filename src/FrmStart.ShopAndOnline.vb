@@ -160,7 +160,7 @@ Partial Public Class FrmStart
     End Sub
 
     Private Sub FileSelect_FileorDirectory_Selected(ByVal FileOrDir As String, ByVal OutType As ctlFileSelect.FileOrDirectory) Handles FileSelect.FileorDirectory_Selected
-        If (OutType <> 0) Then
+        If OutType <> ctlFileSelect.FileOrDirectory.NONE Then
             'sortie du fichier selectionné & validation
             FileSelect.Hide()
             FileSelect.Close()

@@ -499,10 +499,9 @@ Public Class NewShop
             pNeedToSave = Value
             If Not Value Then
                 If Not Me Is Nothing Then
-                    ' The 1 converts to True for SwitchOffSaveFlag.
-                    SeekUpdated_ProdLst(1)
-                    SeekUpdated_Produits(1)
-                    SeekUpdated_Rayons(1)
+                    SeekUpdated_ProdLst(True)
+                    SeekUpdated_Produits(True)
+                    SeekUpdated_Rayons(True)
                 End If
             End If
         End Set

@@ -1,7 +1,7 @@
 Imports Microsoft.WindowsCE.Forms
 ''' <summary>
 ''' Touch picker for folders and files. It reports the result only through FileorDirectory_Selected
-''' and hides itself first; a cancel is reported as an empty path with type NONE (0).
+''' and hides itself first; a cancel is reported as an empty path with type NONE.
 ''' </summary>
 Public Class ctlFileSelect
     Public Enum FileOrDirectory
@@ -309,8 +309,8 @@ Public Class ctlFileSelect
     End Sub
 
     Private Sub senseButtonCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
-        ' The 0 type and empty path are how the host tells a cancel apart from a real selection.
-        RaiseEvent FileorDirectory_Selected("", 0)
+        ' The NONE type and empty path are how the host tells a cancel apart from a real selection.
+        RaiseEvent FileorDirectory_Selected("", FileOrDirectory.NONE)
         Me.Hide()
     End Sub
 
