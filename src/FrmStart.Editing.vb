@@ -298,7 +298,7 @@ Partial Public Class FrmStart
             If SpdcdItmProperties(Pl.Produit) = Windows.Forms.DialogResult.OK Then
 
                 'update de l'item sur l'IHM
-                SenseTools.UdpateSenseListItem(SelectedSpdcdItem, senseListCtrl)
+                SenseTools.UpdateSenseListItem(SelectedSpdcdItem, senseListCtrl)
                 PreviousSelectedItem = Nothing
                 SelectedItem(SelectedSpdcdItem)
             End If
@@ -307,7 +307,7 @@ Partial Public Class FrmStart
 
             If SpdcdItmProperties(SelectedSpdcdItem.Tag) = Windows.Forms.DialogResult.OK Then
 
-                SenseTools.UdpateSenseListItem(SelectedSpdcdItem, senseListCtrl)
+                SenseTools.UpdateSenseListItem(SelectedSpdcdItem, senseListCtrl)
                 PreviousSelectedItem = Nothing
                 SelectedItem(SelectedSpdcdItem)
             End If

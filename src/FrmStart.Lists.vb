@@ -430,7 +430,7 @@ Partial Public Class FrmStart
                     If pr Is Nothing Then
                         Dim genPRIsPositive As DialogResult = SpdcdItmProperties(NewShop.PrToFind)
                         If genPRIsPositive = DialogResult.OK Then
-                            UdpateSenseListItem(itm, senseListCtrl, False)
+                            UpdateSenseListItem(itm, senseListCtrl, False)
                             senseTextToFind.Text = NewShop.PrToFind.Nom
                             find_FindIt(True)
                             ' The product just accepted in the properties dialog is taken to be
@@ -445,7 +445,7 @@ Partial Public Class FrmStart
                         ' In manual sort mode a second tap does not open the properties dialog.
                         If Not MnuSortManual.Checked Then
                             SpdcdItmProperties(NewShop.PrToFind)
-                            UdpateSenseListItem(itm, senseListCtrl, False)
+                            UpdateSenseListItem(itm, senseListCtrl, False)
                         End If
 
                     End If
@@ -457,7 +457,7 @@ Partial Public Class FrmStart
             ElseIf itm.Tag.GetType Is GetType(Rayon) Then
                 If Not MnuSortManual.Checked Then
                     SpdcdItmProperties(itm.Tag)
-                    UdpateSenseListItem(itm, senseListCtrl, False)
+                    UpdateSenseListItem(itm, senseListCtrl, False)
                 End If
                 Exit Sub
             End If

@@ -32,7 +32,7 @@ Partial Public Class FrmStart
         MyShopNew.NeedToSave = True
     End Sub
 
-    Private Sub ctxtGen_ResetList_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuShopping_ResetList.Click
+    Private Sub MnuShopping_ResetList_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuShopping_ResetList.Click
 
         DeleteList()
 

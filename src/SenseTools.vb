@@ -17,7 +17,7 @@ Friend Class SenseTools
     ''' Refreshes an entry from its Tag, which is a Produit or a ProdList for checkbox entries and a
     ''' Rayon for more-entries.
     ''' </summary>
-    Public Shared Sub UdpateSenseListItem(ByVal IItm As ISenseListItem, ByVal SenseList As SenseListControl, Optional ByVal NoBitmap As Boolean = False)
+    Public Shared Sub UpdateSenseListItem(ByVal IItm As ISenseListItem, ByVal SenseList As SenseListControl, Optional ByVal NoBitmap As Boolean = False)
 
         If IItm.GetType Is GetType(SensePanelCheckboxItem) Then
             Dim Itm As SensePanelCheckboxItem = CType(IItm, SensePanelCheckboxItem)
@@ -233,8 +233,8 @@ Friend Class SenseTools
         If MovingItem Is ReplacedItem Then Return MovingItem
         ' Indexes are read before the swap, because the swap does not move the entries themselves.
         ' An index above 32767 overflows the Int16 conversion.
-        Dim lnewost As Int16 = CType(ReplacedItem.Index, Int16)
-        Dim loldost As Int16 = CType(MovingItem.Index, Int16)
+        Dim newIndex As Int16 = CType(ReplacedItem.Index, Int16)
+        Dim oldIndex As Int16 = CType(MovingItem.Index, Int16)
 
         If MovingItem.GetType Is GetType(SensePanelCheckboxItem) Then
             Dim Moving As SensePanelCheckboxItem = CType(MovingItem, SensePanelCheckboxItem)
@@ -259,7 +259,7 @@ Friend Class SenseTools
                 .SecondaryText = Moving.SecondaryText
                 .Status = Moving.Status
                 .Tag = Moving.Tag
-                CType(.Tag, Produit).Ordre = lnewost
+                CType(.Tag, Produit).Ordre = newIndex
                 CType(.Tag, Produit).NeedToSave = True
             End With
 
@@ -270,7 +270,7 @@ Friend Class SenseTools
                 .SecondaryText = tmpItm.SecondaryText
                 .Status = tmpItm.Status
                 .Tag = tmpItm.Tag
-                CType(.Tag, Produit).Ordre = loldost
+                CType(.Tag, Produit).Ordre = oldIndex
                 CType(.Tag, Produit).NeedToSave = True
             End With
             Return Replaced
@@ -295,7 +295,7 @@ Friend Class SenseTools
                 .Tag = Moving.Tag
 
 
-                CType(.Tag, Rayon).Ordre = lnewost
+                CType(.Tag, Rayon).Ordre = newIndex
                 CType(.Tag, Rayon).NeedToSave = True
             End With
 
@@ -305,7 +305,7 @@ Friend Class SenseTools
                 .PrimaryText = tmpItm.PrimaryText
                 .SecondaryText = tmpItm.SecondaryText
                 .Tag = tmpItm.Tag
-                CType(.Tag, Rayon).Ordre = loldost
+                CType(.Tag, Rayon).Ordre = oldIndex
                 CType(.Tag, Rayon).NeedToSave = True
             End With
 
@@ -323,10 +323,10 @@ Friend Class SenseTools
     ''' </summary>
     Public Shared Function ItemMove(ByRef Item1 As ISenseListItem, ByRef Item2 As ISenseListItem, ByRef Lst As SenseListControl) As ISenseListItem
 
-        Dim loldost As Int16 = Item1.Index
-        Dim lnewost As Int16 = Item2.Index
+        Dim oldIndex As Int16 = Item1.Index
+        Dim newIndex As Int16 = Item2.Index
         Dim Direction As Sens
-        If loldost > lnewost Then
+        If oldIndex > newIndex Then
             Direction = Sens.HAUT
         Else
             Direction = Sens.BAS
@@ -335,30 +335,30 @@ Friend Class SenseTools
         If Item1.GetType Is GetType(SensePanelCheckboxItem) Then
             Dim c As Int16
             If Direction = Sens.BAS Then
-                For c = loldost To lnewost - 1
+                For c = oldIndex To newIndex - 1
                     ItemMove(Lst.Item(c), Lst.Item(c + 1), True)
                 Next
-                Return Lst(lnewost)
+                Return Lst(newIndex)
             ElseIf Direction = Sens.HAUT Then
                 ' Step -1 is required here, because the loop counts down from the higher index.
-                For c = loldost To lnewost + 1 Step -1
+                For c = oldIndex To newIndex + 1 Step -1
                     ItemMove(Lst.Item(c), Lst.Item(c - 1), True)
                 Next
-                Return Lst(lnewost)
+                Return Lst(newIndex)
             End If
 
         ElseIf Item1.GetType Is GetType(SensePanelMoreItem) Then
             Dim c As Int16
             If Direction = Sens.BAS Then
-                For c = loldost To lnewost - 1
+                For c = oldIndex To newIndex - 1
                     ItemMove(Lst.Item(c), Lst.Item(c + 1), True)
                 Next
-                Return Lst(lnewost)
+                Return Lst(newIndex)
             ElseIf Direction = Sens.HAUT Then
-                For c = loldost To lnewost + 1 Step -1
+                For c = oldIndex To newIndex + 1 Step -1
                     ItemMove(Lst.Item(c), Lst.Item(c - 1), True)
                 Next
-                Return Lst(lnewost)
+                Return Lst(newIndex)
             End If
         End If
         Return Nothing
