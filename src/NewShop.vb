@@ -89,8 +89,7 @@ Public Class NewShop
     End Sub
 
     Public Function DefaultwindowSize() As Size
-        Dim bounds As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
-        Return New Size(bounds.Width, System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)
+        Return MdlStart.DefaultwindowSize()
     End Function
 #End Region
 
